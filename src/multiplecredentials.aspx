@@ -1,4 +1,4 @@
-<%@ Page language="vb" autoeventwireup="false" inherits="remotesessionlauncher_multiplecredentials" EnableViewState="true" ViewStateMode="Enabled" ValidateRequest="true" EnableViewStateMac="true" ViewStateEncryptionMode="Always" CodeFile="multiplecredentials.aspx.vb" %>
+<%@ Page language="vb" autoeventwireup="false" inherits="remotesessionlauncher_multiplecredentials" EnableViewState="true" ViewStateMode="Enabled" ValidateRequest="true" EnableViewStateMac="true" ViewStateEncryptionMode="Always" CodeBehind="multiplecredentials.aspx.vb" %>
 
 
 <!DOCTYPE html>
