@@ -5,7 +5,7 @@
 Public Class SignInHandler
     Implements IHttpHandler, SessionState.IRequiresSessionState
 
-    Private Const WindowPage As String = "<!DOCTYPE html><html><body style=""margin: 0; height: 100vh;"">" +
+    Private Const WindowPage As String = "<!DOCTYPE html><html><head><link rel=""icon"" href=""data:,""></head><body style=""margin: 0; height: 100vh;"">" +
         "<iframe id=""dialog"" src=""{0}"" style=""position: absolute; border: 1px solid #888;""></iframe><script>" +
         "var frame = document.getElementById('dialog');" +
         "frame.radWindow = {{" +
