@@ -57,7 +57,7 @@ Public Class RadComboBox
 
     Public ReadOnly Property SelectedValue As String
         Get
-            Return If(SelectedItem Is Nothing, "", SelectedItem.Value)
+            Return If(SelectedItem?.Value, "")
         End Get
     End Property
 
