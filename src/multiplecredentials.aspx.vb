@@ -29,8 +29,7 @@ Partial Public Class remotesessionlauncher_multiplecredentials
 
             ' get list of available credentials
             Dim intItemCount As Integer = 1
-            Dim dt As New DataTable
-            dt = Passwordstate.RemoteSessionCredential.QueryRemoteSessionCredentialsForHost(Session("HostID"))
+            Dim dt As DataTable = Passwordstate.RemoteSessionCredential.QueryRemoteSessionCredentialsForHost(Session("HostID"))
 
             For Each dr As DataRow In dt.Rows
 
@@ -128,7 +127,7 @@ Partial Public Class remotesessionlauncher_multiplecredentials
         ' even if the browser never opens the connection.
         Passwordstate.Audit.AddHostAuditing("Remote Session Connection", Notes, 0, 0, HostSiteID)
 
-        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "OpenWindow", strScript.ToString(), True)
+        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "OpenWindow", strScript, True)
 
     End Sub
 
